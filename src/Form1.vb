@@ -17,8 +17,8 @@ Public Class Form1
         If OpenResult = False Then Exit Sub
         ObjDT = Nothing
         Try
-            ' HDR=YES takes the first sheet row as column names.
-            ObjConn = New OleDbConnection("PROVIDER=Microsoft.ACE.OLEDB.12.0;Data Source=" & OpenFileDialog1.FileName & ";Extended Properties=""Excel 12.0 Xml;HDR=YES"";")
+            ' "Excel 8.0" opens the old .xls format; HDR=YES takes the first sheet row as column names.
+            ObjConn = New OleDbConnection("PROVIDER=Microsoft.ACE.OLEDB.12.0;Data Source=" & OpenFileDialog1.FileName & ";Extended Properties=""" & If(OpenFileDialog1.FileName.ToLower.EndsWith(".xls"), "Excel 8.0", "Excel 12.0 Xml") & ";HDR=YES"";")
             ObjConn.Open()
             ' The fourth restriction limits the schema rows to TABLE_TYPE "TABLE".
             ObjDT = ObjConn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
@@ -41,7 +41,7 @@ Public Class Form1
 
     Private Sub cmbSheets_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSheets.SelectedIndexChanged
         Try
-            Dim ConStr As String = "PROVIDER=Microsoft.ACE.OLEDB.12.0;Data Source=" & OpenFileDialog1.FileName & ";Extended Properties=""Excel 12.0 Xml;HDR=YES"";"
+            Dim ConStr As String = "PROVIDER=Microsoft.ACE.OLEDB.12.0;Data Source=" & OpenFileDialog1.FileName & ";Extended Properties=""" & If(OpenFileDialog1.FileName.ToLower.EndsWith(".xls"), "Excel 8.0", "Excel 12.0 Xml") & ";HDR=YES"";"
             ' Doubling "]" keeps a sheet name inside the brackets, e.g. "a]b$" becomes "[a]]b$]".
             Dim sql As String = String.Format("SELECT * FROM [{0}]", cmbSheets.Text.Replace("]", "]]"))
             Dim objConn As New OleDbConnection(ConStr)

@@ -7,17 +7,20 @@ Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
         Private ReadOnly DataSource As String
+        Private ReadOnly ExtendedProperties As String
         ' One table for each sheet, named as the sheet, while the connection is open.
         Friend Sheets As DataSet
 
         Public Sub New(connectionString As String)
             Dim builder As New Common.DbConnectionStringBuilder With {.ConnectionString = connectionString}
             DataSource = builder("Data Source")
+            ExtendedProperties = builder("Extended Properties")
         End Sub
 
         Public Sub Open()
             Dim workbook As New DataSet()
-            Using stream As IO.Stream = IO.File.OpenRead(DataSource), reader = ExcelDataReader.ExcelReaderFactory.CreateReader(stream)
+            ' "Excel 8.0" reads the old .xls format, "Excel 12.0 Xml" the .xlsx format.
+            Using stream As IO.Stream = IO.File.OpenRead(DataSource), reader = If(ExtendedProperties.StartsWith("Excel 8.0"), ExcelDataReader.ExcelReaderFactory.CreateBinaryReader(stream), ExcelDataReader.ExcelReaderFactory.CreateOpenXmlReader(stream))
                 Do
                     Dim table As DataTable = workbook.Tables.Add(reader.Name)
                     ' HDR=YES: the first row gives the column names.
