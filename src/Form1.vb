@@ -61,7 +61,7 @@ Public Class Form1
 
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         End Try
     End Sub
 End Class
