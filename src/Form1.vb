@@ -2,7 +2,6 @@ Imports System.Data.OleDb
 
 Public Class Form1
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        Dim OpenResult As Boolean
         Dim ObjConn As OleDbConnection
         Dim ObjDT As DataTable
         Dim Row As DataRow
@@ -13,8 +12,7 @@ Public Class Form1
         DataGridView1.DataSource = Nothing
         DataGridView1.Rows.Clear()
         OpenFileDialog1.Filter = "Microsoft Office Excel 2007|*.xlsx|Microsoft Office Excel 972003|*.xls"
-        OpenResult = OpenFileDialog1.ShowDialog() = DialogResult.OK
-        If OpenResult = False Then Exit Sub
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ObjDT = Nothing
         Try
             ' "Excel 8.0" opens the old .xls format; HDR=YES takes the first sheet row as column names.
